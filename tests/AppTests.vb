@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Starts the built app as a process, types each line after the last with pauses of 300 ms, and
+' Starts the built app as a process, types the lines with a pause of 300 ms after each, and
 ' reads all it prints.
 Public Class AppTests
     Private Shared Function Run(folder As String, ParamArray lines As String()) As (Code As Integer, Output As String)
