@@ -21,6 +21,10 @@ Public NotInheritable Class MainPage
 
         theBS = Await BlinkStick.FindFirstAsync
 
+        If theBS Is Nothing Then
+            Return
+        End If
+
         Await theBS.OpenDeviceAsync(BlinkStickDeviceEnum.BlinkStickPro)
 
         theBS.Mode = 2

@@ -18,8 +18,9 @@ Namespace BlinkStickUniversal
     Public Class BlinkStick
         Private Shared ReadOnly PluggedIn As New BlinkStick
 
+        ' Finds none while BLINKSTICK_UNPLUGGED is set.
         Public Shared Function FindFirstAsync() As Task(Of BlinkStick)
-            Return Task.FromResult(PluggedIn)
+            Return Task.FromResult(If(Environment.GetEnvironmentVariable("BLINKSTICK_UNPLUGGED") Is Nothing, PluggedIn, Nothing))
         End Function
 
         Public Function OpenDeviceAsync(device As BlinkStickDeviceEnum) As Task

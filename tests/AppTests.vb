@@ -58,5 +58,10 @@ Public Class AppTests
                 Next
             Next
         Next
+
+        Environment.SetEnvironmentVariable("BLINKSTICK_UNPLUGGED", "1")
+        Dim unplugged = Run(AppContext.BaseDirectory, "Start", "Stop")
+        Environment.SetEnvironmentVariable("BLINKSTICK_UNPLUGGED", Nothing)
+        Assert.Equal(0, unplugged.Code)
     End Sub
 End Class
