@@ -9,6 +9,8 @@ Public NotInheritable Class MainPage
 
     Dim mStop As Boolean
 
+    Dim mRunning As Boolean
+
     Public Sub New()
         Me.InitializeComponent()
     End Sub
@@ -19,9 +21,17 @@ Public NotInheritable Class MainPage
 
     Private Async Sub button_Click(sender As Object, e As RoutedEventArgs) Handles button.Click
 
+        ' Start again keeps the one loop going, even one still ending after Stop.
+        If mRunning Then
+            mStop = False
+            Return
+        End If
+        mRunning = True
+
         theBS = Await BlinkStick.FindFirstAsync
 
         If theBS Is Nothing Then
+            mRunning = False
             Return
         End If
 
@@ -43,6 +53,7 @@ Public NotInheritable Class MainPage
             theColour = RgbColor.FromRgb(rand.Next(254), rand.Next(254), rand.Next(254))
             Await theBS.SetColorAsync(0, ledIndex, theColour)
         Loop Until mStop
+        mRunning = False
 
         Return
     End Sub
