@@ -54,7 +54,5 @@ Public NotInheritable Class MainPage
             Await theBS.SetColorAsync(0, ledIndex, theColour)
         Loop Until mStop
         mRunning = False
-
-        Return
     End Sub
 End Class
