@@ -41,7 +41,7 @@ Public NotInheritable Class MainPage
 
         Dim rand = New Random()
         Dim ledIndex As Integer
-        Dim theColour = New RgbColor
+        Dim theColour As RgbColor
 
         ' Reset here so Start works again after an earlier Stop.
         mStop = False
